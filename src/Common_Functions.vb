@@ -18,6 +18,10 @@ Friend Module Common_Functions
 	Const bIsBeta As Boolean = False     'Set for Beta versions: Set to False for released versions
 	Const lBetaLevel As Short = 3        'Beta license level (Arcview)
 	Const dBetaExpiration As Date = #6/15/2010#
+	Const strMLCL164PrivateKey As String = "Q7v#kR2m!Lw9"
+	Const strMLCL686PrivateKey As String = "z4N&pX8t@Hc3"
+	Const strMLCL485PrivateKey As String = "J6s$eB1y%Fd5"
+	Const strMLCL943DemoPrivateKey As String = "u2W*gT7q^Ma0"
 	Dim m_dLicenseChecked As Date
 	Dim m_lLicenseLevel As FENDEVEXLicense
 
@@ -134,7 +138,7 @@ Friend Module Common_Functions
 		MyCD.Modulus = 686
 		Select Case MyCD.Status(sName, sSerialNumber, #3/4/2009 9:50:40 AM#, strMLCL686PrivateKey)
 			Case CDkey.CDStatus.CDOkay
-				lLicense = FENDEVEXLicense.FENDEVEXEditor
+				lLicense = FENDEVEXLicense.FENDEVEXPro
 				GoTo Found
 			Case CDkey.CDStatus.CDExpired
 				lLicense = 0
@@ -237,7 +241,7 @@ same5:			'Check the LicenseKey.ini file
 						MyCD.Modulus = 686
 						Select Case MyCD.Status(sName, sSerialNumber, #3/4/2009 9:50:40 AM#, strMLCL686PrivateKey)
 							Case CDkey.CDStatus.CDOkay
-								LicenseLevel = FENDEVEXLicense.FENDEVEXEditor
+								LicenseLevel = FENDEVEXLicense.FENDEVEXPro
 								Return LicenseLevel
 						End Select
 						MyCD.Modulus = 485

@@ -60,6 +60,17 @@ Module General_Functions
         Return resultBitmap
     End Function
     ''' <summary>
+    ''' A display transformation whose visible bounds are the device's pixels, 0,0 to width,height.
+    ''' The device's resolution is not asked for.
+    ''' </summary>
+    Public Function CreateTransFromDC(ByVal hDC As Integer, ByVal width As Integer, ByVal height As Integer) As ITransformation
+        Dim pBounds As IEnvelope = New EnvelopeClass()
+        pBounds.PutCoords(0, 0, width, height)
+        Dim pDisplayTransformation As IDisplayTransformation = New DisplayTransformation()
+        pDisplayTransformation.VisibleBounds = pBounds
+        CreateTransFromDC = pDisplayTransformation
+    End Function
+    ''' <summary>
     ''' Builds a geometry suited to the symbol type. Markers get the envelope centroid, and lines
     ''' and text get a two-point polyline along the envelope's LowerLeft to LowerRight edge. Every
     ''' other symbol gets the caller's own envelope object back.
