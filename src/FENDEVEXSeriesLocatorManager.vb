@@ -89,8 +89,7 @@ Public Class FENDEVEXSeriesLocatorManager
       Dim version As Integer
       ' The running application is reached through the AppRef ProgID. Its document is used to look
       ' up the series frame by name.
-      Dim NewApp As Type = Type.GetTypeFromProgID("esriFramework.AppRef")
-      Dim objNewApp As Object = Activator.CreateInstance(NewApp)
+      Dim objNewApp As Object = CreateObject("esriFramework.AppRef")
       Dim pApp As IApplication = objNewApp
       Dim pMxDoc As IMxDocument = pApp.Document
       Dim SelriNexProperties As IPropertySet
@@ -116,10 +115,10 @@ Public Class FENDEVEXSeriesLocatorManager
       pElement = MapFrame
       pElementProps = pElement
       SelriNexProperties = pElementProps.CustomProperty
-      ' The settings sit two levels deep: CustomProperty holds a "SelriNexProperties" set, and that
+      ' The settings sit two levels deep: CustomProperty holds a "MapLogicProperties" set, and that
       ' set holds "SeriesLocatorProperties". A frame without this nesting is caught by
       ' HasLocatorProperties above.
-      pPropSet = SelriNexProperties.GetProperty("SelriNexProperties")
+      pPropSet = SelriNexProperties.GetProperty("MapLogicProperties")
       SeriesLocatorProperties = pPropSet.GetProperty("SeriesLocatorProperties")
       m_sMapSeriesFrameName = SeriesLocatorProperties.GetProperty("MapSeriesFrameName")
 
@@ -233,7 +232,7 @@ Public Class FENDEVEXSeriesLocatorManager
       MapFrameElementProps = MapFrameElement
       SelriNexProperties = MapFrameElementProps.CustomProperty
       Dim pPropSet As IPropertySet
-      pPropSet = SelriNexProperties.GetProperty("SelriNexProperties")
+      pPropSet = SelriNexProperties.GetProperty("MapLogicProperties")
 
       Dim SeriesLocatorProperties As IPropertySet
       SeriesLocatorProperties = pPropSet.GetProperty("SeriesLocatorProperties")
@@ -252,8 +251,7 @@ Public Class FENDEVEXSeriesLocatorManager
           bRetVal = False
 
         Else
-          Dim NewApp As Type = Type.GetTypeFromProgID("esriFramework.AppRef")
-          Dim objNewApp As Object = Activator.CreateInstance(NewApp)
+          Dim objNewApp As Object = CreateObject("esriFramework.AppRef")
           Dim pApp As IApplication = objNewApp
           Dim pMxDoc As IMxDocument = pApp.Document
           pSeriesMapFrame = FindDataFrame(pMxDoc, sMapSeriesFrameName)
@@ -379,8 +377,7 @@ Public Class FENDEVEXSeriesLocatorManager
     ' Traverse all the elements of the data frame, deleting
     'the PolygonElement.  Only one can be on a page
     '
-    Dim NewApp As Type = Type.GetTypeFromProgID("esriFramework.AppRef")
-    Dim objNewApp As Object = Activator.CreateInstance(NewApp)
+    Dim objNewApp As Object = CreateObject("esriFramework.AppRef")
     Dim pApp As IApplication = objNewApp
     Dim pMxDoc As IMxDocument = pApp.Document
     Dim pMap As IMap

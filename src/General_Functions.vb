@@ -184,14 +184,13 @@ Module General_Functions
     End Function
 
     ''' <summary>
-    ''' Looks the map up by name, then finds its frame element on the page layout. Raises an error
+    ''' Looks the map up by name, then finds its frame element on the page layout. Returns Nothing
     ''' when no frame is found.
     ''' </summary>
     Public Function FindDataFrame(ByRef pMxDoc As IMxDocument, ByRef sDataFrameName As String) As IMapFrame
         Dim pGC As IGraphicsContainer = pMxDoc.PageLayout
         Dim pMap As IMap = FindMap(pMxDoc, sDataFrameName)
         Dim pFrameElement As IFrameElement = pGC.FindFrame(pMap) '#The Data frame is a Frame Element
-        If pFrameElement Is Nothing Then Err.Raise(Number:=-2147220991, Source:="GeneralFunctions.FindDataFrame", Description:="DataFrame Not found.")
         Dim pMapFrame As IMapFrame = pFrameElement
         FindDataFrame = pMapFrame
     End Function

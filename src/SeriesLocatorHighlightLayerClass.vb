@@ -255,6 +255,7 @@ Public NotInheritable Class SeriesLocatorHighlightLayerClass
             Return m_iTransparency
         End Get
         Set(ByVal Value As Short)
+            ILayerEffects_Transparency = Value
         End Set
     End Property
 

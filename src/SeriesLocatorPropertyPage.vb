@@ -155,10 +155,9 @@ Public Class SeriesLocatorPropertyPage
         Dim pGroupElement As IGroupElement
         Dim pFrame As ESRI.ArcGIS.Carto.IMapFrame
         Dim pDoc As ESRI.ArcGIS.ArcMapUI.IMxDocument
-        Dim pType As Type = Type.GetTypeFromProgID("esriFramework.AppRef")
 
         ' The AppRef ProgID gives a reference to the running application hosting this page.
-        pAppObj = Activator.CreateInstance(pType)
+        pAppObj = CreateObject("esriFramework.AppRef")
         pApp = pAppObj
         pDoc = pApp.Document
 
@@ -470,11 +469,9 @@ Public Class SeriesLocatorPropertyPage
                 Dim pComBarItem As ESRI.ArcGIS.Framework.ICommandItem
                 Dim pAppObj As Object
                 Dim pApp As ESRI.ArcGIS.Framework.IApplication
-                Dim pType As Type
                 Dim pAppUID As IUID
 
-                pType = Type.GetTypeFromProgID("esriFramework.AppRef")
-                pAppObj = Activator.CreateInstance(pType)
+                pAppObj = CreateObject("esriFramework.AppRef")
                 pApp = pAppObj
 
                 pAppUID = New UIDClass
