@@ -70,7 +70,7 @@ Namespace FENDEVEXExceptionHandler
 
     Public Class HandledExceptionManager
         Public Shared Sub ShowDialog(ByVal strWhatHappened As String, ByVal strHowUserAffected As String, ByVal strWhatUserCanDo As String, ByVal objException As Exception)
-            Console.Error.WriteLine(strWhatHappened.TrimEnd() & " " & strHowUserAffected & " " & strWhatUserCanDo)
+            Console.Error.WriteLine(String.Join(" ", {strWhatHappened.Trim(), strHowUserAffected, strWhatUserCanDo}.Where(Function(text) text <> "")))
             Console.Error.WriteLine(objException.Message)
         End Sub
     End Class
