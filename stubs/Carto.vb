@@ -150,7 +150,7 @@ Namespace ESRI.ArcGIS.Carto
         ''' <summary>The frame, top level or inside a group element, that shows the given map.</summary>
         Public Function FindFrame(ByVal frameObject As Object) As Object Implements IGraphicsContainer.FindFrame
             For Each element In Elements.Concat(Elements.OfType(Of GroupElement).SelectMany(Function(g) g.Elements))
-                If TypeOf element Is IMapFrame AndAlso frameObject IsNot Nothing AndAlso CType(element, IMapFrame).Map Is frameObject Then Return element
+                If TypeOf element Is IMapFrame AndAlso CType(element, IMapFrame).Map Is frameObject Then Return element
             Next
             Return Nothing
         End Function

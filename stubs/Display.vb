@@ -151,8 +151,7 @@ Namespace ESRI.ArcGIS.Display
             Dim rgb = CType(m_symbol, IFillSymbol).Color.RGB
             Dim alpha = If(Filter Is Nothing, 255, CInt(Filter.Transparency))
             Using path As New GraphicsPath(FillMode.Alternate), brush As New SolidBrush(Color.FromArgb(alpha, rgb And &HFF, (rgb >> 8) And &HFF, (rgb >> 16) And &HFF)), pen As New Pen(Color.Black, 0)
-                Dim rings = If(TypeOf Geometry Is Polygon, CType(Geometry, Polygon).Rings, New List(Of List(Of IPoint)) From {New List(Of IPoint) From {Geometry.Envelope.LowerLeft, Geometry.Envelope.UpperLeft, Geometry.Envelope.UpperRight, Geometry.Envelope.LowerRight}})
-                For Each ring In rings
+                For Each ring In CType(Geometry, Polygon).Rings
                     path.AddPolygon(ring.Select(Function(p) New PointF(CSng(p.X), CSng(p.Y))).ToArray())
                 Next
                 m_graphics.FillPath(brush, path)

@@ -197,7 +197,7 @@ Namespace ESRI.ArcGIS.Geometry
     ''' <summary>Rings of points; AddPoint extends the last ring, the first ring is the outer one.</summary>
     Public Class Polygon
         Inherits Geometry
-        Implements IPolygon, IPointCollection, ITopologicalOperator2, IArea, ITransform2D
+        Implements IPolygon, IPointCollection, ITopologicalOperator2
         Public ReadOnly Rings As New List(Of List(Of IPoint))
 
         Public Sub AddPoint(ByVal inPoint As IPoint) Implements IPointCollection.AddPoint
@@ -212,12 +212,6 @@ Namespace ESRI.ArcGIS.Geometry
             Next
             Return result
         End Function
-
-        Public ReadOnly Property Centroid As IPoint Implements IArea.Centroid
-            Get
-                Return CType(Envelope, IArea).Centroid
-            End Get
-        End Property
 
         Public Function Difference(ByVal other As IGeometry) As IGeometry Implements ITopologicalOperator2.Difference
             Dim result As New Polygon With {.SpatialReference = SpatialReference}
