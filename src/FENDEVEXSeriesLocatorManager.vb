@@ -56,7 +56,7 @@ Public Class FENDEVEXSeriesLocatorManager
   Private m_bInvertHighlight As Boolean
   Private m_bHideMap As Boolean
   Private m_bCanDrawMap As Boolean
-  Private m_dPageRotation As Integer
+  Private m_dPageRotation As Double
   Private m_pMapSeriesManager As FENDEVEXMapSeries.FENDEVEXMapSeriesManager
   Private m_pSeriesMapFrame As IMapFrame
 
@@ -300,6 +300,8 @@ Public Class FENDEVEXSeriesLocatorManager
         Err.Raise(vbObjectError + 513, "FENDEVEXSeriesLocatorManager.SetMapToPageNumber", _
            "MapFrame has not been set.")
       End If
+      ' Without a Map Series Frame Name there is no MapSeriesManager class, so nothing happens
+      If m_sMapSeriesFrameName = "<None>" Then Exit Sub
 
       ' An out-of-range number raises into the Catch, and the page feature and map are left as
       ' they were.
@@ -531,7 +533,11 @@ Public Class FENDEVEXSeriesLocatorManager
         Dim pElement As IElement
         Dim pFillShapeElement As IFillShapeElement
         pElement = New PolygonElement
-        pElement.Geometry = pPolygon
+        If m_bInvertHighlight = True Then
+          pElement.Geometry = pPolygon
+        Else
+          pElement.Geometry = pFeaturePolygon
+        End If
         pFillShapeElement = pElement
         pFillShapeElement.Symbol = m_pHighlightSymbol
         Dim pElementProperties As IElementProperties

@@ -23,40 +23,42 @@ Module General_Functions
         Dim hDC As IntPtr = drawGraphics.GetHdc()
         Dim shape As IGeometry = Nothing
 
-        If hDC <> 0 Then
-            Dim extEnvelope As IEnvelope = New EnvelopeClass()
+        Try
+            If hDC <> 0 Then
+                Dim extEnvelope As IEnvelope = New EnvelopeClass()
 
-            ' Markers, text and lines get the lower half of the bitmap; with width 32 and height
-            ' 16 the envelope is (0, 8) to (32, 16). Height 15 gives 7.5, since "/" divides as
-            ' floating point.
-            If TypeOf symbol Is IMarkerSymbol Then
-                extEnvelope.PutCoords(pixelPerInch, ((height - (pixelPerInch))) / 2, (width - pixelPerInch), (height - (pixelPerInch)))
-            ElseIf TypeOf symbol Is ITextSymbol Then
-                extEnvelope.PutCoords(pixelPerInch, ((height - (pixelPerInch))) / 2, (width - pixelPerInch), (height - (pixelPerInch)))
-            ElseIf (TypeOf symbol Is ILineSymbol) Or (TypeOf symbol Is ITextSymbol) Then
-                extEnvelope.PutCoords(pixelPerInch, ((height - (pixelPerInch))) / 2, (width - pixelPerInch), (height - (pixelPerInch)))
-            Else
-                ' Any other symbol, such as a fill, gets the whole bitmap, e.g. (0, 0) to (32,
-                ' 16).
-                extEnvelope.PutCoords(pixelPerInch, pixelPerInch, (width - (pixelPerInch)), (height - (pixelPerInch)))
+                ' Markers, text and lines get the lower half of the bitmap; with width 32 and height
+                ' 16 the envelope is (0, 8) to (32, 16). Height 15 gives 7.5, since "/" divides as
+                ' floating point.
+                If TypeOf symbol Is IMarkerSymbol Then
+                    extEnvelope.PutCoords(pixelPerInch, ((height - (pixelPerInch))) / 2, (width - pixelPerInch), (height - (pixelPerInch)))
+                ElseIf TypeOf symbol Is ITextSymbol Then
+                    extEnvelope.PutCoords(pixelPerInch, ((height - (pixelPerInch))) / 2, (width - pixelPerInch), (height - (pixelPerInch)))
+                ElseIf (TypeOf symbol Is ILineSymbol) Or (TypeOf symbol Is ITextSymbol) Then
+                    extEnvelope.PutCoords(pixelPerInch, ((height - (pixelPerInch))) / 2, (width - pixelPerInch), (height - (pixelPerInch)))
+                Else
+                    ' Any other symbol, such as a fill, gets the whole bitmap, e.g. (0, 0) to (32,
+                    ' 16).
+                    extEnvelope.PutCoords(pixelPerInch, pixelPerInch, (width - (pixelPerInch)), (height - (pixelPerInch)))
+                End If
+
+                Dim transform As ITransformation = CreateTransFromDC(CInt(hDC), width, height)
+                shape = CreateSymShape(symbol, extEnvelope)
+
+                If (Not transform Is Nothing) And (Not shape Is Nothing) Then
+                    ' SetupDC must come before Draw and ResetDC after it, and all three before the HDC
+                    ' is released.
+                    symbol.SetupDC(CInt(hDC), transform)
+                    symbol.Draw(shape)
+                    symbol.ResetDC()
+                Else
+                    Err.Raise(-2147214496, "basDrawSymbol.DrawToDC", "Could not create required Transformation or Geometry for this draw operation.")
+                End If
             End If
-
-            Dim transform As ITransformation = CreateTransFromDC(CInt(hDC), width, height)
-            shape = CreateSymShape(symbol, extEnvelope)
-
-            If (Not transform Is Nothing) And (Not shape Is Nothing) Then
-                ' SetupDC must come before Draw and ResetDC after it, and all three before the HDC
-                ' is released.
-                symbol.SetupDC(CInt(hDC), transform)
-                symbol.Draw(shape)
-                symbol.ResetDC()
-            Else
-                Err.Raise(-2147214496, "basDrawSymbol.DrawToDC", "Could not create required Transformation or Geometry for this draw operation.")
-            End If
-        End If
-
-        drawGraphics.ReleaseHdc(hDC)
-        drawGraphics.Dispose()
+        Finally
+            drawGraphics.ReleaseHdc(hDC)
+            drawGraphics.Dispose()
+        End Try
         Return resultBitmap
     End Function
     ''' <summary>

@@ -68,6 +68,7 @@ Public NotInheritable Class SeriesLocatorHighlightLayerClass
             ' If anything above throws, the error is only traced and the layer may be left
             ' partly built. Draw therefore tests the filter for Nothing.
             m_pDisplayFilter = New TransparencyDisplayFilter
+            ILayerEffects_Transparency = m_iTransparency
         Catch ex As Exception
             System.Diagnostics.Trace.WriteLine(ex.Message)
         End Try
@@ -82,7 +83,9 @@ Public NotInheritable Class SeriesLocatorHighlightLayerClass
         'Only draw when visible (user may have turned if visible or turned it off)
         If m_bVisible Then
             ' The filter is applied only when transparency is above zero. This is the same
-            ' test UsesFilter reports, so the display knows when to honour it.
+            ' test UsesFilter reports, so the display knows when to honour it. The display's own
+            ' filter is put back afterwards, so other layers don't draw through this one.
+            Dim pPreviousFilter As ITransparencyDisplayFilter = Display.Filter
             If Not (m_pDisplayFilter Is Nothing) AndAlso m_iTransparency > 0 Then
                 Display.Filter = m_pDisplayFilter
             End If
@@ -90,6 +93,7 @@ Public NotInheritable Class SeriesLocatorHighlightLayerClass
             Display.SetSymbol(m_pHighlightSymbol)
             ' Shape must be set before a geography-phase draw while the layer is visible.
             Display.DrawPolygon(m_pHighlightShape)
+            Display.Filter = pPreviousFilter
         End If
     End Sub
 
@@ -114,7 +118,7 @@ Public NotInheritable Class SeriesLocatorHighlightLayerClass
         ' A stream whose format number is below 1 leaves the constructor defaults in place.
         Dim iOneNum As Short = CShort(Stream.Read)
         If iOneNum >= 1 Then
-            Me.m_iTransparency = CShort(Stream.Read)
+            Me.ILayerEffects_Transparency = CShort(Stream.Read)
             Me.m_iScale = CShort(Stream.Read)
             Me.m_pHighlightSymbol = DirectCast(Stream.Read, ISymbol)
             Me.m_pHighlightShape = DirectCast(Stream.Read, IPolygon)

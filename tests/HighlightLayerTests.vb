@@ -21,14 +21,21 @@ Public Class HighlightLayerTests
         Assert.Equal(120S, restored.SymbolScale)
         Assert.Same(symbol, restored.Symbol)
         Assert.Same(layer.Shape, restored.Shape)
+        Dim display As New RecordingDisplay
+        CType(restored, ILayer).Draw(esriDrawPhase.esriDPGeography, display, Nothing)
+        Assert.Equal(New Short?(178), display.Opacities.Single())
     End Sub
 
     <Fact>
     Public Sub DrawsOnlyInTheGeographyPhaseThroughTheFilterWhenTransparent()
         Dim layer As IHighlightLayer = New SeriesLocatorHighlightLayerClass()
         layer.Shape = Host.Square(0, 0, 10)
-        layer.Transparency = 0
         Dim display As New RecordingDisplay
+        CType(layer, ILayer).Draw(esriDrawPhase.esriDPGeography, display, Nothing)
+        Assert.Equal(New Short?(64), display.Opacities.Single())
+        Assert.Null(display.Filter)
+        display = New RecordingDisplay
+        layer.Transparency = 0
         CType(layer, ILayer).Draw(esriDrawPhase.esriDPAnnotation, display, Nothing)
         Assert.Empty(display.Drawn)
         CType(layer, ILayer).Draw(esriDrawPhase.esriDPGeography, display, Nothing)

@@ -120,4 +120,18 @@ Public Class LocatorManagerTests
         AssertEnvelope({before.XMin, before.YMin, before.XMax, before.YMax}, m_host.LocatorMap.Extent)
         Assert.Single(m_host.HighlightLayers())
     End Sub
+
+    <Fact>
+    Public Sub WithoutASeriesFrameNameAPageChangesNothingAndRaisesNothing()
+        Dim before = m_host.LocatorMap.Extent, stderr = Console.Error, errors As New IO.StringWriter
+        Console.SetError(errors)
+        Try
+            m_host.TurnTo(1, "MapSeriesFrameName", "<None>", "CenterMap", True)
+        Finally
+            Console.SetError(stderr)
+        End Try
+        Assert.Equal("", errors.ToString())
+        AssertEnvelope({before.XMin, before.YMin, before.XMax, before.YMax}, m_host.LocatorMap.Extent)
+        Assert.Empty(m_host.HighlightLayers())
+    End Sub
 End Class
