@@ -442,9 +442,8 @@ Public Class FENDEVEXSeriesLocatorManager
 
     Dim pPolygon As IPolygon
     If m_bHighlightCurrent = True Then
-      ' ShapeCopy gives separate geometries, so projecting or differencing them leaves the
+      ' ShapeCopy gives a separate geometry, so projecting or differencing it leaves the
       ' feature's stored shape unchanged.
-      pPolygon = m_pFeature.ShapeCopy
       Dim pFeaturePolygon As IPolygon
       pFeaturePolygon = m_pFeature.ShapeCopy
       Dim pFeatureSRef As ISpatialReference
@@ -457,6 +456,8 @@ Public Class FENDEVEXSeriesLocatorManager
         pFeaturePolygon.SpatialReference = pFeatureSRef
         pFeaturePolygon.Project(pMapSRef)
       End If
+      ' The highlight is the page in map coordinates; InvertHighlight replaces it below.
+      pPolygon = pFeaturePolygon
 
       If m_bInvertHighlight Then
         Dim pWorldEnv As IEnvelope
@@ -533,11 +534,7 @@ Public Class FENDEVEXSeriesLocatorManager
         Dim pElement As IElement
         Dim pFillShapeElement As IFillShapeElement
         pElement = New PolygonElement
-        If m_bInvertHighlight = True Then
-          pElement.Geometry = pPolygon
-        Else
-          pElement.Geometry = pFeaturePolygon
-        End If
+        pElement.Geometry = pPolygon
         pFillShapeElement = pElement
         pFillShapeElement.Symbol = m_pHighlightSymbol
         Dim pElementProperties As IElementProperties
