@@ -48,7 +48,7 @@ Public Class HighlightLayerTests
     End Sub
 
     <Fact>
-    Public Sub HighlightkLayerGivesBackWhatWasSet()
+    Public Sub HighlightLayerGivesBackWhatWasSet()
         Dim layer As IHighlightLayer = CreateObject("FENDEVEXSeriesLocatorFrame.IHighlightLayer")
         Dim symbol As New SimpleFillSymbol, shape = Host.Square(0, 0, 1)
         layer.Transparency = 20

@@ -5,7 +5,7 @@ Imports System.Runtime.InteropServices
 ''' creates it by that name.
 ''' </summary>
 <ProgId("FENDEVEXSeriesLocatorFrame.IHighlightLayer")> _
-Public Class HighlightkLayer
+Public Class HighlightLayer
     Implements IHighlightLayer
 
     Private m_Transparency As Short
