@@ -114,7 +114,7 @@ Module General_Functions
             Dim pMapLogicPSet As IPropertySet = pElementCustomPSet.GetProperty("MapLogicProperties")
             pItemPSet = pMapLogicPSet.GetProperty("SeriesLocatorProperties")
         Else
-            Err.Raise(Number:=-2147220991, Source:="SeriesLocatorProperties.GetLocatorProperties", Description:="MapFrame has no locator properties.")
+            Err.Raise(Number:=vbObjectError + 513, Source:="SeriesLocatorProperties.GetLocatorProperties", Description:="MapFrame has no locator properties.")
         End If
 
         'Return
