@@ -89,8 +89,7 @@ Public Class FENDEVEXSeriesLocatorManager
       Dim version As Integer
       ' The running application is reached through the AppRef ProgID. Its document is used to look
       ' up the series frame by name.
-      Dim objNewApp As Object = CreateObject("esriFramework.AppRef")
-      Dim pApp As IApplication = objNewApp
+      Dim pApp As IApplication = CreateObject("esriFramework.AppRef")
       Dim pMxDoc As IMxDocument = pApp.Document
       Dim SelriNexProperties As IPropertySet
       Dim pElement As IElement
@@ -251,8 +250,7 @@ Public Class FENDEVEXSeriesLocatorManager
           bRetVal = False
 
         Else
-          Dim objNewApp As Object = CreateObject("esriFramework.AppRef")
-          Dim pApp As IApplication = objNewApp
+          Dim pApp As IApplication = CreateObject("esriFramework.AppRef")
           Dim pMxDoc As IMxDocument = pApp.Document
           pSeriesMapFrame = FindDataFrame(pMxDoc, sMapSeriesFrameName)
           If (pSeriesMapFrame Is Nothing) Then
@@ -342,13 +340,10 @@ Public Class FENDEVEXSeriesLocatorManager
 
 
   Public Sub AddLocatorProperties(ByRef MapFrame As Carto.IMapFrame, ByRef SeriesProperties As IPropertySet)
-    Dim bRetVal As Object
     '
     ' Set the Locator Property of MapFrame
-    bRetVal = SetLocatorProperties(MapFrame, SeriesProperties)
-
     ' A False result raises. The frame already held in m_pMapFrame stays bound.
-    If Not bRetVal Then
+    If Not SetLocatorProperties(MapFrame, SeriesProperties) Then
       Err.Raise(vbObjectError + 513, "FENDEVEXSeriesLocatorManager.AddLocatorProperties", _
          "Error attempting to set locator properties.")
     End If
@@ -379,8 +374,7 @@ Public Class FENDEVEXSeriesLocatorManager
     ' Traverse all the elements of the data frame, deleting
     'the PolygonElement.  Only one can be on a page
     '
-    Dim objNewApp As Object = CreateObject("esriFramework.AppRef")
-    Dim pApp As IApplication = objNewApp
+    Dim pApp As IApplication = CreateObject("esriFramework.AppRef")
     Dim pMxDoc As IMxDocument = pApp.Document
     Dim pMap As IMap
     Dim pActiveView As IActiveView
@@ -398,15 +392,13 @@ Public Class FENDEVEXSeriesLocatorManager
     End If
 
     pActiveView = pMap
-    Dim Rotation As Double
     ' Rotation is reset for every page. When RotateMap is off, SetMapExtent then treats the map as
     ' unrotated. When it is on, the series frame's current display rotation is copied.
     m_dPageRotation = 0
     If m_bRotateMap = True Then
       Dim lFrameView As ESRI.ArcGIS.Carto.IActiveView
       lFrameView = m_pSeriesMapFrame.Map
-      Rotation = lFrameView.ScreenDisplay.DisplayTransformation.Rotation
-      m_dPageRotation = Rotation
+      m_dPageRotation = lFrameView.ScreenDisplay.DisplayTransformation.Rotation
       pActiveView.ScreenDisplay.DisplayTransformation.Rotation = m_dPageRotation
     End If
 

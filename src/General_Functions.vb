@@ -364,13 +364,11 @@ Module General_Functions
     ''' or Nothing.
     ''' </summary>
     Public Function FindHighlightLayer(ByRef sLayerName As String, ByRef pMap As IMap) As IHighlightLayer
-        Dim pFHL As IHighlightLayer
         For i As Short = 0 To pMap.LayerCount - 1
             If TypeOf pMap.Layer(i) Is IHighlightLayer Then
                 Dim pLayer As ILayer = pMap.Layer(i)
                 If UCase(pLayer.Name) = UCase(sLayerName) Then
-                    pFHL = pLayer
-                    FindHighlightLayer = pFHL
+                    FindHighlightLayer = pLayer
                     Exit Function
                 End If
             End If

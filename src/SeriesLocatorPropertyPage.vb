@@ -144,7 +144,7 @@ Public Class SeriesLocatorPropertyPage
     ''' Lists the layout's map series frames and copies the loaded settings into the controls.
     ''' </summary>
     Private Sub PopulateForm()
-        Dim x, pAppObj As Object
+        Dim x As Object
         Dim pApp As ESRI.ArcGIS.Framework.IApplication
         Dim pElement As ESRI.ArcGIS.Carto.IElement
         Dim pElementProps As ESRI.ArcGIS.Carto.IElementProperties
@@ -157,8 +157,7 @@ Public Class SeriesLocatorPropertyPage
         Dim pDoc As ESRI.ArcGIS.ArcMapUI.IMxDocument
 
         ' The AppRef ProgID gives a reference to the running application hosting this page.
-        pAppObj = CreateObject("esriFramework.AppRef")
-        pApp = pAppObj
+        pApp = CreateObject("esriFramework.AppRef")
         pDoc = pApp.Document
 
         m_pMapSeriesFrames = New Collection
@@ -442,7 +441,6 @@ Public Class SeriesLocatorPropertyPage
 
         Dim pNewSeriesLocatorProperties As IPropertySet
         Dim pObjectCopy As IObjectCopy
-        Dim pUnk As Object
         Dim pSeriesLocatorManager As FENDEVEXSeriesLocatorManager
         Dim bOkay As Boolean
 
@@ -454,7 +452,7 @@ Public Class SeriesLocatorPropertyPage
             pNewSeriesLocatorProperties = pObjectCopy.Copy(m_SeriesLocatorProperties)
 
             ' Set new LocatorProperties to the object
-            pUnk = SetLocatorProperties(m_MapFrame, pNewSeriesLocatorProperties)
+            SetLocatorProperties(m_MapFrame, pNewSeriesLocatorProperties)
 
             pSeriesLocatorManager = New FENDEVEXSeriesLocatorManager
 
@@ -467,12 +465,10 @@ Public Class SeriesLocatorPropertyPage
                 ' This may turn "Can Draw" back to "Can Not Draw" on Apply if the changes 
                 '  make the Series Locator get worse instead of better
                 Dim pComBarItem As ESRI.ArcGIS.Framework.ICommandItem
-                Dim pAppObj As Object
                 Dim pApp As ESRI.ArcGIS.Framework.IApplication
                 Dim pAppUID As IUID
 
-                pAppObj = CreateObject("esriFramework.AppRef")
-                pApp = pAppObj
+                pApp = CreateObject("esriFramework.AppRef")
 
                 pAppUID = New UIDClass
                 pAppUID.Value = "FENDEVEXLayoutsCmds.RefreshLayout"
