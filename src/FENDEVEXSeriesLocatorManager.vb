@@ -260,14 +260,14 @@ Public Class FENDEVEXSeriesLocatorManager
             '
             ' Have the Series Properties been set
             '
-            Dim m_pMapSeriesManager As FENDEVEXMapSeries.FENDEVEXMapSeriesManager
-            m_pMapSeriesManager = New FENDEVEXMapSeries.FENDEVEXMapSeriesManager()
-            m_pMapSeriesManager.Reset()
-            If Not m_pMapSeriesManager.IsMapSeriesFrame(pSeriesMapFrame) Then
+            Dim pMapSeriesManager As FENDEVEXMapSeries.FENDEVEXMapSeriesManager
+            pMapSeriesManager = New FENDEVEXMapSeries.FENDEVEXMapSeriesManager()
+            pMapSeriesManager.Reset()
+            If Not pMapSeriesManager.IsMapSeriesFrame(pSeriesMapFrame) Then
               ' The Series Properties have dissappeared
               bRetVal = False
             Else
-              If Not m_pMapSeriesManager.CanDrawPages(pSeriesMapFrame) Then
+              If Not pMapSeriesManager.CanDrawPages(pSeriesMapFrame) Then
                 ' The Series can't draw pages
                 bRetVal = False
               Else
@@ -396,9 +396,9 @@ Public Class FENDEVEXSeriesLocatorManager
     ' unrotated. When it is on, the series frame's current display rotation is copied.
     m_dPageRotation = 0
     If m_bRotateMap = True Then
-      Dim lFrameView As ESRI.ArcGIS.Carto.IActiveView
-      lFrameView = m_pSeriesMapFrame.Map
-      m_dPageRotation = lFrameView.ScreenDisplay.DisplayTransformation.Rotation
+      Dim pFrameView As ESRI.ArcGIS.Carto.IActiveView
+      pFrameView = m_pSeriesMapFrame.Map
+      m_dPageRotation = pFrameView.ScreenDisplay.DisplayTransformation.Rotation
       pActiveView.ScreenDisplay.DisplayTransformation.Rotation = m_dPageRotation
     End If
 

@@ -116,8 +116,8 @@ Public NotInheritable Class SeriesLocatorHighlightLayerClass
 
     Public Overrides Sub Load(ByVal Stream As ESRI.ArcGIS.esriSystem.IVariantStream)
         ' A stream whose format number is below 1 leaves the constructor defaults in place.
-        Dim iOneNum As Short = CShort(Stream.Read)
-        If iOneNum >= 1 Then
+        Dim iVersion As Short = CShort(Stream.Read)
+        If iVersion >= 1 Then
             Me.ILayerEffects_Transparency = CShort(Stream.Read)
             Me.m_iScale = CShort(Stream.Read)
             Me.m_pHighlightSymbol = DirectCast(Stream.Read, ISymbol)
