@@ -27,7 +27,7 @@ Public NotInheritable Class SeriesLocatorHighlightLayerClass
     Public Const EventsId As String = "74032296-6A7E-4E68-AEC5-01107ABB3FD0"
 
 
-    Private m_bVisible As String
+    Private m_bVisible As Boolean
     Private m_pHighlightSymbol As ISymbol
     Private m_iTransparency As Short
     Private m_pHighlightShape As IPolygon
